@@ -40,7 +40,7 @@ Public Class CustomFormInput
             Me.Left = (Screen.PrimaryScreen.Bounds.Width - Me.Width) / 2
             Me.Top = (Screen.PrimaryScreen.Bounds.Height - Me.Height) / 2
         Catch ex As Exception
-            AppUtilities.LogError(AppServices.MainForm.Info.Version.ToString & " -> " & System.Reflection.MethodInfo.GetCurrentMethod().DeclaringType.Name & " -> " & System.Reflection.MethodInfo.GetCurrentMethod().Name & " -> (" & New System.Diagnostics.StackFrame(1, True).GetMethod().Name & ")", ex)
+            AppUtilities.LogError(My.Application.Info.Version.ToString & " -> " & System.Reflection.MethodInfo.GetCurrentMethod().DeclaringType.Name & " -> " & System.Reflection.MethodInfo.GetCurrentMethod().Name & " -> (" & New System.Diagnostics.StackFrame(1, True).GetMethod().Name & ")", ex)
         End Try
     End Sub
 
@@ -50,7 +50,7 @@ Public Class CustomFormInput
             ' lines.
             If (e.KeyCode = Keys.Return And Not Me.txtInput.Multiline) Then e.SuppressKeyPress = False : Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Catch ex As Exception
-            AppUtilities.LogError(AppServices.MainForm.Info.Version.ToString & " -> " & System.Reflection.MethodInfo.GetCurrentMethod().DeclaringType.Name & " -> " & System.Reflection.MethodInfo.GetCurrentMethod().Name & " -> (" & New System.Diagnostics.StackFrame(1, True).GetMethod().Name & ")", ex)
+            AppUtilities.LogError(My.Application.Info.Version.ToString & " -> " & System.Reflection.MethodInfo.GetCurrentMethod().DeclaringType.Name & " -> " & System.Reflection.MethodInfo.GetCurrentMethod().Name & " -> (" & New System.Diagnostics.StackFrame(1, True).GetMethod().Name & ")", ex)
         End Try
     End Sub
 

@@ -67,7 +67,7 @@ Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.None)
             Me.Left = (Screen.PrimaryScreen.Bounds.Width - Me.Width) / 2
             Me.Top = (Screen.PrimaryScreen.Bounds.Height - Me.Height) / 2
         Catch ex As Exception
-            AppUtilities.LogError(AppServices.MainForm.Info.Version.ToString & " -> " & System.Reflection.MethodInfo.GetCurrentMethod().DeclaringType.Name & " -> " & System.Reflection.MethodInfo.GetCurrentMethod().Name & " -> (" & New System.Diagnostics.StackFrame(1, True).GetMethod().Name & ")", ex)
+            AppUtilities.LogError(My.Application.Info.Version.ToString & " -> " & System.Reflection.MethodInfo.GetCurrentMethod().DeclaringType.Name & " -> " & System.Reflection.MethodInfo.GetCurrentMethod().Name & " -> (" & New System.Diagnostics.StackFrame(1, True).GetMethod().Name & ")", ex)
         End Try
     End Sub
 

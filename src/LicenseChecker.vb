@@ -25,7 +25,7 @@ Module LicenseChecker
 
                 Dim dataKey = AppUtilities.ProcessText(AppUtilities.ReadWriteXmlSetting(AppUtilities.ConfigMode.Read, "System", "sData3", AppUtilities.DataFolder & "\Config-All.xdta", "", False, False, "", ""), 2)
                 Dim responseKey = AppUtilities.ProcessText(AppUtilities.ReadWriteXmlSetting(AppUtilities.ConfigMode.Read, "System", "sData4", AppUtilities.DataFolder & "\Config-All.xdta", "", False, False, "", ""), 2)
-                Dim appTitle As String = AppServices.MainForm.Info.Title & " V" & AppServices.MainForm.Info.Version.Major & "." & AppServices.MainForm.Info.Version.Minor.ToString("00")
+                Dim appTitle As String = My.Application.Info.Title & " V" & My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor.ToString("00")
                 ' ProcessText mode 2 must be undone before decrypting, the reverse of how the
                 ' value is written.
                 storedData = AppUtilities.ProcessText(storedData, 2)
@@ -185,7 +185,7 @@ Module LicenseChecker
             Return result
         Catch ex As Exception
             ' StackFrame(1) names the caller in the log entry.
-            AppUtilities.LogError(AppServices.MainForm.Info.Version.ToString & " -> " & System.Reflection.MethodInfo.GetCurrentMethod.DeclaringType.Name & " -> " & System.Reflection.MethodInfo.GetCurrentMethod.Name & " -> (" & New StackFrame(1, True).GetMethod().Name & ")", ex)
+            AppUtilities.LogError(My.Application.Info.Version.ToString & " -> " & System.Reflection.MethodInfo.GetCurrentMethod.DeclaringType.Name & " -> " & System.Reflection.MethodInfo.GetCurrentMethod.Name & " -> (" & New StackFrame(1, True).GetMethod().Name & ")", ex)
             Return failResult
         End Try
     End Function
@@ -329,7 +329,7 @@ Module LicenseChecker
             crypt = Nothing
             Return txt
         Catch ex As Exception
-            AppUtilities.LogError(AppServices.MainForm.Info.Version.ToString & " -> " & System.Reflection.MethodInfo.GetCurrentMethod.DeclaringType.Name & " -> " & System.Reflection.MethodInfo.GetCurrentMethod.Name & " -> (" & New StackFrame(1, True).GetMethod().Name & ")", ex)
+            AppUtilities.LogError(My.Application.Info.Version.ToString & " -> " & System.Reflection.MethodInfo.GetCurrentMethod.DeclaringType.Name & " -> " & System.Reflection.MethodInfo.GetCurrentMethod.Name & " -> (" & New StackFrame(1, True).GetMethod().Name & ")", ex)
             Return String.Empty
         End Try
     End Function
@@ -344,7 +344,7 @@ Module LicenseChecker
             crypt = Nothing
             Return txt
         Catch ex As Exception
-            AppUtilities.LogError(AppServices.MainForm.Info.Version.ToString & " -> " & System.Reflection.MethodInfo.GetCurrentMethod.DeclaringType.Name & " -> " & System.Reflection.MethodInfo.GetCurrentMethod.Name & " -> (" & New StackFrame(1, True).GetMethod().Name & ")", ex)
+            AppUtilities.LogError(My.Application.Info.Version.ToString & " -> " & System.Reflection.MethodInfo.GetCurrentMethod.DeclaringType.Name & " -> " & System.Reflection.MethodInfo.GetCurrentMethod.Name & " -> (" & New StackFrame(1, True).GetMethod().Name & ")", ex)
             Return String.Empty
         End Try
     End Function
@@ -359,7 +359,7 @@ Module LicenseChecker
             crypt = Nothing
             Return txt
         Catch ex As Exception
-            AppUtilities.LogError(AppServices.MainForm.Info.Version.ToString & " -> " & System.Reflection.MethodInfo.GetCurrentMethod.DeclaringType.Name & " -> " & System.Reflection.MethodInfo.GetCurrentMethod.Name & " -> (" & New StackFrame(1, True).GetMethod().Name & ")", ex)
+            AppUtilities.LogError(My.Application.Info.Version.ToString & " -> " & System.Reflection.MethodInfo.GetCurrentMethod.DeclaringType.Name & " -> " & System.Reflection.MethodInfo.GetCurrentMethod.Name & " -> (" & New StackFrame(1, True).GetMethod().Name & ")", ex)
             Return String.Empty
         End Try
     End Function
@@ -415,7 +415,7 @@ Module LicenseChecker
 
             Return retResult
         Catch ex As Exception
-            AppUtilities.LogError(AppServices.MainForm.Info.Version.ToString & " -> " & System.Reflection.MethodInfo.GetCurrentMethod.DeclaringType.Name & " -> " & System.Reflection.MethodInfo.GetCurrentMethod.Name & " -> (" & New StackFrame(1, True).GetMethod().Name & ")", ex)
+            AppUtilities.LogError(My.Application.Info.Version.ToString & " -> " & System.Reflection.MethodInfo.GetCurrentMethod.DeclaringType.Name & " -> " & System.Reflection.MethodInfo.GetCurrentMethod.Name & " -> (" & New StackFrame(1, True).GetMethod().Name & ")", ex)
             Return "1"
         End Try
     End Function

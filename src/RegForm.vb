@@ -40,7 +40,7 @@ Public Class RegForm
             cmdActivate.Enabled = False
             cmdActivate.Refresh()
 
-            Dim AppVersion As String = AppServices.MainForm.Info.Title & " V" & AppServices.MainForm.Info.Version.Major & "." & AppServices.MainForm.Info.Version.Minor.ToString("00")
+            Dim AppVersion As String = My.Application.Info.Title & " V" & My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor.ToString("00")
 
             Dim ServerCode As String
             Dim EncryptionKeyX As String = AppUtilities.ReadWriteXmlSetting(AppUtilities.ConfigMode.Read, "System", "sData1", AppUtilities.DataFolder & "\Config-All.xdta", "", False, False, "", "")
@@ -123,7 +123,7 @@ SkipX:
             cmdActivate.Refresh()
 
         Catch ex As Exception
-            AppUtilities.LogError(AppServices.MainForm.Info.Version.ToString & " -> " & _
+            AppUtilities.LogError(My.Application.Info.Version.ToString & " -> " & _
                 System.Reflection.MethodInfo.GetCurrentMethod.DeclaringType.Name & " -> " & _
                 System.Reflection.MethodInfo.GetCurrentMethod.Name & " -> (" & _
                 New System.Diagnostics.StackFrame(1, True).GetMethod.Name & ")", ex)
