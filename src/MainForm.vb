@@ -26,6 +26,7 @@ Public Class MainForm
             '
             AppUtilities.SecretKey = "<SECRET_KEY>"
             AppUtilities.BackupFolder = "yyyyMMddHHmmss"
+            AppUtilities.DebugMode = My.Settings.DebugMode
             commonFilesFolder = Environment.GetFolderPath(Environment.SpecialFolder.CommonProgramFiles)
             AppUtilities.ConfigFile = Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location)
             '
@@ -55,12 +56,12 @@ Public Class MainForm
             '
             Dim licenseState As String
             If isDebugging = True Then
-                licenseState = TextHelper.MaskValue("o5lu", "hYBR", False)
+                licenseState = LicenseChecker.ValidateLicense("o5lu", "hYBR", False)
             Else
                 If uninstallArg = String.Empty Then
-                    licenseState = TextHelper.MaskValue("o5lu", "hYBR", True)
+                    licenseState = LicenseChecker.ValidateLicense("o5lu", "hYBR", True)
                 Else
-                    licenseState = TextHelper.MaskValue("o5lu", "hYBR", False)
+                    licenseState = LicenseChecker.ValidateLicense("o5lu", "hYBR", False)
                 End If
             End If
             'end check activation
@@ -436,7 +437,7 @@ Public Class MainForm
             pdfLib.FindImages()
             '
             Dim demoState As String
-            demoState = TextHelper.MaskValue("t03E", "xRsg", False)
+            demoState = LicenseChecker.ValidateLicense("t03E", "xRsg", False)
             '
             Dim index As Integer
             For index = lstVImage.Items.Count - 1 To 0 Step -1
