@@ -147,7 +147,7 @@ Public Class MainForm
     End Sub
     Private Sub ShowImageFitted(ByRef pictureBox As PictureBox, ByVal imagePath As String, ByVal resizeBox As Boolean, Optional ByVal clearFirst As Boolean = True)
         Try
-            Dim sourceImage As Image = Image.FromFile(imagePath)
+            Dim sourceImage As Image = Image.FromStream(New MemoryStream(File.ReadAllBytes(imagePath)))
             Dim sourceWidth, sourceHeight As Integer
             sourceWidth = sourceImage.Size.Width
             sourceHeight = sourceImage.Size.Height
