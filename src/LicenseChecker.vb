@@ -106,8 +106,8 @@ Module LicenseChecker
                             _msgBox = False
                             Dim aboutForm As New AboutForm
                             aboutForm.picClose.Visible = False
-                            aboutForm.lblVersion.Text = "Loading, Please wait..."
                             aboutForm.Show()
+                            aboutForm.lblVersion.Text = "Loading, Please wait..."
                             System.Windows.Forms.Application.DoEvents()
 
                             ' The first two characters of appId wrap the ciphertext; appId shorter
@@ -174,8 +174,8 @@ Module LicenseChecker
                 If _msgBox Then
                     Dim aboutForm As New AboutForm
                     aboutForm.picClose.Visible = False
-                    aboutForm.lblVersion.Text = "Loading, Please wait..."
                     aboutForm.Show()
+                    aboutForm.lblVersion.Text = "Loading, Please wait..."
                     System.Windows.Forms.Application.DoEvents()
                     Threading.Thread.Sleep(2000)
                     aboutForm.Close() : aboutForm.Dispose() : aboutForm = Nothing
