@@ -66,7 +66,6 @@ Namespace Chilkat
 
         Private Function NewAes() As Aes
             Dim aes As Aes = Aes.Create()
-            aes.Mode = If(CipherMode.ToLower() = "ecb", Security.Cryptography.CipherMode.ECB, Security.Cryptography.CipherMode.CBC)
             aes.Key = key
             aes.IV = New Byte(15) {}
             Return aes
