@@ -123,11 +123,10 @@ Namespace QPL_v1711
             Return 1
         End Function
 
-        ''' <summary>Adds a .bmp, .jpg, .gif or .png file as a new image, selects it and returns its ID.</summary>
+        ''' <summary>Adds a .bmp, .jpg, .gif or .png file as a new image, keeping its transparency, selects it and returns its ID.</summary>
         Public Function AddImageFromFile(ByVal imageFileName As String, ByVal options As Integer) As Integer
             Dim png As New MemoryStream
             Using source As Image = Image.FromStream(New MemoryStream(File.ReadAllBytes(imageFileName))), flat As New Bitmap(source.Width, source.Height), canvas As Graphics = Graphics.FromImage(flat)
-                canvas.Clear(Color.White)
                 canvas.DrawImage(source, 0, 0, source.Width, source.Height)
                 flat.Save(png, ImageFormat.Png)
             End Using

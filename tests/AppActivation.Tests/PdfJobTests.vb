@@ -138,6 +138,9 @@ Public Class PdfJobTests
         ' Green 50x40 in place of the red image, the blank 60x60, the 400x400 watermark.
         Assert.Equal({"400x400", "50x40", "60x60"}, sizes(0))
         Assert.Equal({"400x400", "50x40"}, sizes(1))
+        ' The watermark keeps its file's transparency (the placeholder is fully transparent), so the page shows through.
+        Dim watermark As PdfDictionary = Images(saved.Pages(0)).Single(Function(image) image.Elements.GetInteger("/Width") = 400)
+        Assert.All(CType(watermark.Elements.GetReference("/SMask").Value, PdfDictionary).Stream.UnfilteredValue, Sub(alpha) Assert.Equal(0, alpha))
         Dim blank As PdfDictionary = Images(saved.Pages(0)).Single(Function(image) image.Elements.GetInteger("/Width") = 60)
         Assert.All(blank.Stream.UnfilteredValue, Sub(sample) Assert.Equal(255, sample))
         For Each page As PdfPage In saved.Pages
