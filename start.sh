@@ -6,7 +6,6 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 dotnet build stubs/LicenseServer -nologo -v q
-dotnet build stubs/SI -nologo -v q
 app=src/bin/Debug/net48
 
 # The application setting DebugMode, True.
@@ -16,10 +15,6 @@ perl -0pi -e 's|(<setting name="DebugMode" serializeAs="String">\s*<value>)False
 data="/usr/share/Contoso Software/S-Ultra PDF Image Replacer"
 mkdir -p "$data"
 [ -f "$data/Config-All.xdta" ] || cp "$app/Config-All.xdta" "$data/"
-
-# The image converter: Mono leaves CommonProgramFiles empty, so the program starts the relative
-# name \Contoso Software\System\SI.dll, which Mono looks up as one file name in the working folder.
-install -m 755 stubs/SI/bin/Debug/net48/SI.dll "$app/\\Contoso Software\\System\\SI.dll"
 
 mono stubs/LicenseServer/bin/Debug/net48/LicenseServer.exe "$data/Config-All.xdta" &
 server=$!
