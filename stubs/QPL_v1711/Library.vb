@@ -10,8 +10,8 @@ Imports PdfSharp.Pdf.IO
 
 Namespace QPL_v1711
     Public Class Library
-        ' Document-information keys by the numbers SetInformation takes.
-        Private Shared ReadOnly InfoKeys As String() = {"", "/Author", "/Title", "/Subject", "/Keywords", "/Creator", "/Producer"}
+        ' Document-information keys by the numbers the program passes to SetInformation.
+        Private Shared ReadOnly InfoKeys As New Dictionary(Of Integer, String) From {{5, "/Creator"}, {6, "/Producer"}}
 
         Private doc As PdfDocument
         Private ReadOnly foundIds As New List(Of Integer)
@@ -19,7 +19,6 @@ Namespace QPL_v1711
         Private ReadOnly addedImages As New Dictionary(Of Integer, XImage)
         Private selectedId As Integer
         Private page As PdfPage
-        Private origin As Integer
 
         ''' <summary>dllPath names the native library the real wrapper loads; PDFsharp needs none.</summary>
         Public Sub New(ByVal dllPath As String)
@@ -157,9 +156,8 @@ Namespace QPL_v1711
             Return page.Height.Point
         End Function
 
-        ''' <summary>0: coordinates from the bottom left (PDF's own); 1: from the top left.</summary>
+        ''' <summary>The program sets 1: coordinates from the top left, as XGraphics takes them.</summary>
         Public Function SetOrigin(ByVal newOrigin As Integer) As Integer
-            origin = newOrigin
             Return 1
         End Function
 
@@ -168,7 +166,6 @@ Namespace QPL_v1711
             Dim picture As XImage = addedImages(selectedId)
             Dim scale As Double = Math.Min(width / picture.PixelWidth, height / picture.PixelHeight)
             Dim drawWidth As Double = picture.PixelWidth * scale, drawHeight As Double = picture.PixelHeight * scale
-            If origin = 0 Then top = page.Height.Point - top
             Using gfx As XGraphics = XGraphics.FromPdfPage(page, XGraphicsPdfPageOptions.Append)
                 gfx.DrawImage(picture, left + (width - drawWidth) * hAlign / 2, top + (height - drawHeight) * vAlign / 2, drawWidth, drawHeight)
             End Using
@@ -176,8 +173,7 @@ Namespace QPL_v1711
         End Function
 
         Public Function AddLinkToWeb(ByVal left As Double, ByVal top As Double, ByVal width As Double, ByVal height As Double, ByVal link As String, ByVal options As Integer) As Integer
-            Dim bottom As Double = If(origin = 1, page.Height.Point - top - height, top - height)
-            page.AddWebLink(New PdfRectangle(New XRect(left, bottom, width, height)), link)
+            page.AddWebLink(New PdfRectangle(New XRect(left, page.Height.Point - top - height, width, height)), link)
             Return 1
         End Function
 

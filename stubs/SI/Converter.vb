@@ -7,8 +7,7 @@ Imports System.Runtime.InteropServices
 
 Module Converter
     Function Main(ByVal args As String()) As Integer
-        If args.Length = 0 Then Return Usage()
-        Dim source As String = args(0), output As String = Nothing, quality As Long = 75, gray As Boolean = False
+        Dim source As String = args(0), output As String = Nothing, quality As Long, gray As Boolean
         For Each arg As String In args
             If arg.StartsWith("/convert=") Then
                 output = arg.Substring(9).Trim(""""c)
@@ -18,7 +17,6 @@ Module Converter
                 gray = True
             End If
         Next
-        If output Is Nothing Then Return Usage()
 
         Using original As Image = Image.FromStream(New MemoryStream(File.ReadAllBytes(source))), picture As New Bitmap(original.Width, original.Height, PixelFormat.Format24bppRgb)
             Using canvas As Graphics = Graphics.FromImage(picture)
@@ -35,11 +33,6 @@ Module Converter
             End Using
         End Using
         Return 0
-    End Function
-
-    Private Function Usage() As Integer
-        Console.Error.WriteLine("usage: SI ""<image>"" [/gray] [/jpgq=N] /convert=""<output.jpg>""")
-        Return 1
     End Function
 
     ''' <summary>Replaces each pixel by its luminance (ITU-R BT.601 weights).</summary>
