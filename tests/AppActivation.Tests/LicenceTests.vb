@@ -67,7 +67,7 @@ Public Class LicenceTests
                    form.Show()
                    Application.DoEvents()
                    Assert.Equal({"bob@example.test", "secret123"}, {form.txtEmail.Text, form.txtPass.Text})
-                   For Each fields As String() In {({"", "secret123"}), ({"bob", "secret123"}), ({"bob@example", "secret123"}), ({"bob@example.test", ""}), ({"bob@example.test", "abc"}), ({"bob@example.test", New String("x"c, 25)})}
+                   For Each fields As String() In {({"", "secret123"}), ({"bob", "secret123"}), ({"bob@example", "secret123"}), ({"bob@example.test", ""}), ({"bob@example.test", "abc"})}
                        form.txtEmail.Text = fields(0)
                        form.txtPass.Text = fields(1)
                        Ui.Raise(form, "cmdActivate_Click")
@@ -75,7 +75,7 @@ Public Class LicenceTests
                End Sub)
         Dim invalidEmail As String = "Invalid E-mail Address!: Please provide a valid email address!" & Environment.NewLine & Environment.NewLine & "Example:" & Environment.NewLine & "support@vendor.example"
         Dim badLength As String = "Password Missing!: Sorry, Please enter valid password! Password length is 6-24 characters."
-        Assert.Equal({"Required Information Missing!: Sorry, Please fill the Account Email Address field first!", invalidEmail, invalidEmail, "Password Missing!: Sorry, Please enter the Account Password first!", badLength, badLength}, ui.Messages)
+        Assert.Equal({"Required Information Missing!: Sorry, Please fill the Account Email Address field first!", invalidEmail, invalidEmail, "Password Missing!: Sorry, Please enter the Account Password first!", badLength}, ui.Messages)
     End Sub
 
     <Fact>

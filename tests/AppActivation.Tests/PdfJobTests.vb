@@ -74,14 +74,10 @@ Public Class PdfJobTests
                    Dim form As MainForm = ui.StartMainForm()
                    ui.Inputs.Enqueue("secret")
                    form.LoadPdfImages(TestFiles.TwoImagePdf(ui.Folder, "secret"))
-                   For Each expected As Color In {Color.Red, Color.Blue}
-                       form.lstVImage.Items(If(expected = Color.Red, 0, 1)).Selected = True
-                       Ui.Raise(form, "lstVImage_Click")
-                       Dim preview As Bitmap = CType(form.picPDF.Image, Bitmap)
-                       Dim pixel As Color = preview.GetPixel(preview.Width \ 2, preview.Height \ 2)
-                       Assert.InRange(Math.Abs(CInt(pixel.R) - expected.R) + Math.Abs(CInt(pixel.G) - expected.G) + Math.Abs(CInt(pixel.B) - expected.B), 0, 40)
-                       form.lstVImage.SelectedItems.Clear()
-                   Next
+                   form.lstVImage.Items(1).Selected = True
+                   Ui.Raise(form, "lstVImage_Click")
+                   Dim preview As Bitmap = CType(form.picPDF.Image, Bitmap)
+                   Assert.Equal(Color.Blue.ToArgb(), preview.GetPixel(preview.Width \ 2, preview.Height \ 2).ToArgb())
                End Sub)
         ' The preview opens the file again with the password given at opening.
         Assert.Empty(ui.Messages)

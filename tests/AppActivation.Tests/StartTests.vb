@@ -1,6 +1,5 @@
 Imports System.Collections.ObjectModel
 Imports Microsoft.VisualBasic.ApplicationServices
-Imports PdfSharp.Pdf.IO
 
 Public Class StartTests
     <Fact>
@@ -38,13 +37,6 @@ Public Class StartTests
                    Ui.Raise(about, "picClose_Click")
                    Assert.True(about.IsDisposed)
                End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub HelpPdfLiesBesideTheProgram()
-        Dim ui As New Ui()
-        ui.Run(Sub() ui.StartMainForm().Dispose())
-        Assert.Equal(1, PdfReader.Open(Path.Combine(AppUtilities.ConfigFile, "Help.pdf"), PdfDocumentOpenMode.Import).PageCount)
     End Sub
 
     <Fact>

@@ -8,8 +8,9 @@ Imports System.Threading
 ''' each modal window it opens. Message boxes are recorded in Messages as "caption: text" and
 ''' answered from Replies (OK once it is empty); CustomFormInput takes the next text of Inputs
 ''' (Nothing, or none left, cancels); a file dialog takes the next path of Files (none left
-''' cancels). Data and log folders are new temporary folders, so nothing is read from or written
-''' to the user's.
+''' cancels). XDG_CONFIG_HOME, where MainForm_Load makes its log folder, is a new temporary folder,
+''' and so are the data and log folders once MainForm has started; before that, MainForm_Load
+''' reads Config-All.xdta from the machine's CommonApplicationData folder.
 ''' </summary>
 Friend NotInheritable Class Ui
     Private Const Instance As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
