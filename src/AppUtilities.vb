@@ -241,12 +241,12 @@ Module AppUtilities
         Try
             Dim xml As New Chilkat.Xml
             If filePath <> "[DATA]" AndAlso System.IO.File.Exists(filePath) Then
-                xml.LoadXmlFile(filePath)
+                If Not xml.LoadXmlFile(filePath) AndAlso mode = ConfigMode.Write Then Throw New System.IO.InvalidDataException("Can't read " & filePath)
             ElseIf filePath = "[DATA]" Then
                 If xmlData = "" Then
                     xml.Tag = "Config"
                 Else
-                    xml.LoadXml(xmlData)
+                    If Not xml.LoadXml(xmlData) AndAlso mode = ConfigMode.Write Then Throw New System.IO.InvalidDataException("Can't read the settings data")
                 End If
             Else
                 xml.Tag = "Config"

@@ -9,6 +9,13 @@ Public Class UtilityTests
         AppUtilities.ReadWriteXmlSetting(AppUtilities.ConfigMode.Write, "System", "Colour", file, "blue")
         Assert.Equal("blue", AppUtilities.ReadWriteXmlSetting(AppUtilities.ConfigMode.Read, "System", "Colour", file))
         Assert.Equal("10", AppUtilities.ReadWriteXmlSetting(AppUtilities.ConfigMode.Read, "System", "Size", file))
+
+        ' A file that can't be read is reported and left as it is, not replaced by the new key alone.
+        Dim broken As String = Path.Combine(AppUtilities.DataFolder, "Broken.xdta")
+        System.IO.File.WriteAllText(broken, "<Config><System><Colour>red</Colour>")
+        ui.Run(Sub() Assert.Equal("", AppUtilities.ReadWriteXmlSetting(AppUtilities.ConfigMode.Write, "System", "Size", broken, "10")))
+        Assert.Equal("<Config><System><Colour>red</Colour>", System.IO.File.ReadAllText(broken))
+        Assert.Equal("Critical Error!!", ui.Messages.Single().Split(":"c)(0))
     End Sub
 
     <Fact>
