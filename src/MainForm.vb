@@ -505,6 +505,8 @@ Public Class MainForm
             End If
         Catch ex As Exception
             AppUtilities.LogError(My.Application.Info.Version.ToString & " -> " & Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " -> " & Reflection.MethodBase.GetCurrentMethod().Name & " -> " & "(" & New StackFrame(1, True).GetMethod().Name & ")", ex)
+            cmdStart.Enabled = True
+            cmdStart.Text = "&Save Updated PDF File"
         End Try
     End Sub
     Private Sub lstVImage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstVImage.Click
@@ -616,6 +618,9 @@ Public Class MainForm
             pdfLib = Nothing
         Catch ex As Exception
             AppUtilities.LogError(My.Application.Info.Version.ToString & " -> " & Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " -> " & Reflection.MethodBase.GetCurrentMethod().Name & " -> " & "(" & New StackFrame(1, True).GetMethod().Name & ")", ex)
+            BrowseSourceButton.Enabled = True
+            BrowseSourceButton.Text = "&Open"
+            cmdStart.Text = "&Save Updated PDF File"
         End Try
     End Sub
     Sub SetEditingState(ByVal enabled As Boolean)
@@ -686,6 +691,8 @@ Public Class MainForm
             cmdStart.Text = "&Save Updated PDF File"
         Catch ex As Exception
             AppUtilities.LogError(My.Application.Info.Version.ToString & " -> " & Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " -> " & Reflection.MethodBase.GetCurrentMethod().Name & " -> " & "(" & New StackFrame(1, True).GetMethod().Name & ")", ex)
+            cmdStart.Enabled = True
+            cmdStart.Text = "&Save Updated PDF File"
         End Try
     End Sub
     Sub ReplaceImageOnAllPages(ByVal pdfLib As QPL_v1711.Library, ByVal oldImageId As Integer, ByVal newImageId As Integer)

@@ -155,9 +155,15 @@ Public Class PdfJobTests
                    Dim pdf As String = TestFiles.TwoImagePdf(ui.Folder)
                    form.LoadPdfImages(pdf)
                    File.Delete(pdf)
+                   ' A preview that fails gives the Save button back.
+                   form.lstVImage.Items(0).Selected = True
+                   Ui.Raise(form, "lstVImage_Click")
+                   Assert.True(form.cmdStart.Enabled)
+                   Assert.Equal("&Save Updated PDF File", form.cmdStart.Text)
                    Ui.Raise(form, "cmdStart_Click")
                End Sub)
-        Assert.Equal({"Source File Not Found!: Sorry, your selected source PDF file does not exist anymore! Please chose another."}, ui.Messages)
+        Assert.Equal("Critical Error!!", ui.Messages(0).Split(":"c)(0))
+        Assert.Equal("Source File Not Found!: Sorry, your selected source PDF file does not exist anymore! Please chose another.", ui.Messages(1))
     End Sub
 
     Private Shared Function Dropped(ByVal file As String) As DragEventArgs
