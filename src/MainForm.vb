@@ -417,6 +417,7 @@ Public Class MainForm
             End If
             '
             cmdStart.Enabled = False
+            grpImages.Enabled = False
             pdfLib = New QPL_v1711.Library(If(isDebugging = True, "c:\Program Files\Foxit Quick PDF Library 17.11\DLL\" & "DebenuPDFLibraryDLL1711.dll", commonFilesFolder & "\Contoso Software\Support\SP.dll"))
             pdfLib.UnlockKey("<PDF_LIBRARY_LICENSE_KEY>")
             Dim result As Integer
@@ -457,7 +458,7 @@ Public Class MainForm
                         Dim isTempCopy As Boolean
                         If AppUtilities.ContainsWideChar(imagePath) = True Then 'if path contains unicode chars
                             isTempCopy = True
-                            File.Copy(imagePath, AppUtilities.LogFolder & "\Unicode" & Path.GetExtension(imagePath))
+                            File.Copy(imagePath, AppUtilities.LogFolder & "\Unicode" & Path.GetExtension(imagePath), True)
                             imagePath = AppUtilities.LogFolder & "\Unicode" & Path.GetExtension(imagePath)
                         Else
                             isTempCopy = False
@@ -473,6 +474,7 @@ Public Class MainForm
                         converter.Start()
                         My.Application.DoEvents()
                         converter.WaitForExit()
+                        converter.Dispose()
                         '
                         newImageId = pdfLib.AddImageFromFile(AppUtilities.LogFolder & "\Temp.jpg", 0)
                         File.Delete(AppUtilities.LogFolder & "\Temp.jpg")
@@ -496,6 +498,7 @@ Public Class MainForm
             pdfLib.SaveToFile(outputPath)
             pdfLib = Nothing
             cmdStart.Enabled = True
+            grpImages.Enabled = True
             cmdStart.Text = "&Save Updated PDF File"
             If demoState = "xRsg" Then
                 MessageBox.Show("In DEMO version saved PDF has DEMO watermark on all pages and also all images that you asked to replace has been grayed (color to Grayscale)! Please purchase and register to remove this restriction.", "Demo Restriction Applied", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -506,6 +509,7 @@ Public Class MainForm
         Catch ex As Exception
             AppUtilities.LogError(My.Application.Info.Version.ToString & " -> " & Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " -> " & Reflection.MethodBase.GetCurrentMethod().Name & " -> " & "(" & New StackFrame(1, True).GetMethod().Name & ")", ex)
             cmdStart.Enabled = True
+            grpImages.Enabled = True
             cmdStart.Text = "&Save Updated PDF File"
         End Try
     End Sub
@@ -638,7 +642,7 @@ Public Class MainForm
     Sub FinalizeDocument(ByVal pdfLib As QPL_v1711.Library, ByVal addWatermark As Boolean)
         Try
             If addWatermark = True Then
-                File.Copy(AppUtilities.ConfigFile & "\PWM.dll", AppUtilities.LogFolder & "\wm.png")
+                File.Copy(AppUtilities.ConfigFile & "\PWM.dll", AppUtilities.LogFolder & "\wm.png", True)
                 Dim pageCount As Integer = pdfLib.PageCount
                 pdfLib.AddImageFromFile(AppUtilities.LogFolder & "\wm.png", 6)
                 File.Delete(AppUtilities.LogFolder & "\wm.png")
