@@ -85,6 +85,7 @@ Public Class AboutForm
 
             ' The region is rebuilt on every paint so it follows the current size.
             Me.Region = New Region(gp)
+            gp.Dispose()
 
         Catch ex As Exception
             AppUtilities.LogError(My.Application.Info.Version.ToString & " -> " & System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.Name & " -> " & System.Reflection.MethodBase.GetCurrentMethod().Name & " -> (" & (New System.Diagnostics.StackFrame(1, True)).GetMethod.Name & ")", ex) ' Leave a message in log file.

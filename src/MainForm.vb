@@ -184,10 +184,12 @@ Public Class MainForm
             End If
             'clear area
             If clearFirst = True Then
-                pictureBox.CreateGraphics.Clear(pictureBox.BackColor)
+                Using canvasOnScreen As Graphics = pictureBox.CreateGraphics : canvasOnScreen.Clear(pictureBox.BackColor) : End Using
             End If
             '
+            Dim previousImage As Image = pictureBox.Image
             pictureBox.Image = fittedBitmap
+            If previousImage IsNot Nothing Then previousImage.Dispose()
             'disposal (very important)
             canvas.Dispose()
             canvas = Nothing
@@ -375,7 +377,7 @@ Public Class MainForm
                 Exit Sub
             End If
             lstVImage.Items.Clear()
-            picPDF.CreateGraphics.Clear(picPDF.BackColor)
+            Using canvasOnScreen As Graphics = picPDF.CreateGraphics : canvasOnScreen.Clear(picPDF.BackColor) : End Using
             pdfPassword = ""
             LoadPdfImages(FileOpenDialog.FileName)
             FileOpenDialog.Dispose()
@@ -534,7 +536,7 @@ Public Class MainForm
                 If extension = ".pdf" Then
                     lstVImage.Items.Clear()
                     pdfPassword = String.Empty
-                    picPDF.CreateGraphics.Clear(picPDF.BackColor)
+                    Using canvasOnScreen As Graphics = picPDF.CreateGraphics : canvasOnScreen.Clear(picPDF.BackColor) : End Using
                     LoadPdfImages(droppedFiles(0))
                 Else
                     MessageBox.Show("Only PDF file can be dropped here.", "Wrong File Format!", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -629,7 +631,7 @@ Public Class MainForm
     End Sub
     Sub SetEditingState(ByVal enabled As Boolean)
         Try
-            picPDF.CreateGraphics.Clear(picPDF.BackColor)
+            Using canvasOnScreen As Graphics = picPDF.CreateGraphics : canvasOnScreen.Clear(picPDF.BackColor) : End Using
             grpImages.Enabled = enabled
             lstVImage.Enabled = enabled
             cmdReplace.Enabled = enabled
@@ -676,7 +678,7 @@ Public Class MainForm
                     MessageBox.Show("Password Error!", "Password Error!", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     pdfLib = Nothing
                     lstVImage.Items.Clear()
-                    picPDF.CreateGraphics.Clear(picPDF.BackColor)
+                    Using canvasOnScreen As Graphics = picPDF.CreateGraphics : canvasOnScreen.Clear(picPDF.BackColor) : End Using
                     SetEditingState(False)
                     cmdStart.Enabled = True
                     cmdStart.Text = "&Save Updated PDF File"
