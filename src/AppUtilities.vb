@@ -358,7 +358,7 @@ Module AppUtilities
             System.IO.Directory.CreateDirectory(folder)
         End If
         Dim fileName As String = String.Format("\{0}-{1}.log", name, time_)
-        WriteFile(folder & "\" & fileName, content, False, False)
+        WriteFile(folder & "\" & fileName, content, False, True)
     End Sub
 
     Public Sub SetGroupEnabled(ByRef group As GroupBox, ByVal enabled As Boolean, Optional ByVal includeSelf As Boolean = True)

@@ -48,7 +48,7 @@ Public Class CustomFormInput
         Try
             ' Enter accepts only in single-line mode, so a multi-line box keeps Enter for new
             ' lines.
-            If (e.KeyCode = Keys.Return And Not Me.txtInput.Multiline) Then e.SuppressKeyPress = False : Me.DialogResult = System.Windows.Forms.DialogResult.OK
+            If (e.KeyCode = Keys.Return And Not Me.txtInput.Multiline) Then e.SuppressKeyPress = True : Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Catch ex As Exception
             AppUtilities.LogError(My.Application.Info.Version.ToString & " -> " & System.Reflection.MethodInfo.GetCurrentMethod().DeclaringType.Name & " -> " & System.Reflection.MethodInfo.GetCurrentMethod().Name & " -> (" & New System.Diagnostics.StackFrame(1, True).GetMethod().Name & ")", ex)
         End Try
