@@ -1,6 +1,6 @@
 Module AppUtilities
 
-    Public DataFolder, LogFolder, ConfigFile, SecretKey, BackupFolder As String
+    Public DataFolder, LogFolder, ProgramFolder, SecretKey, BackupFolder As String
     Public DebugMode As Boolean
 
     Public Enum ConfigMode As Integer

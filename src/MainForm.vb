@@ -28,17 +28,17 @@ Public Class MainForm
             AppUtilities.BackupFolder = "yyyyMMddHHmmss"
             AppUtilities.DebugMode = My.Settings.DebugMode
             commonFilesFolder = Environment.GetFolderPath(Environment.SpecialFolder.CommonProgramFiles)
-            AppUtilities.ConfigFile = Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location)
+            AppUtilities.ProgramFolder = Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location)
             '
             Dim args() As String = Environment.GetCommandLineArgs()
             Dim uninstallArg As String = Array.Find(args, AddressOf IsUninstallArg)
             args = Nothing
             If Debugger.IsAttached = True Then
                 isDebugging = True
-                AppUtilities.DataFolder = AppUtilities.ConfigFile & "\..\..\..\Files"
-                AppUtilities.LogFolder = AppUtilities.ConfigFile & "\..\..\..\Files"
-                AppUtilities.ConfigFile &= "\..\..\..\Files"
-                AppUtilities.ConfigFile = Path.GetFullPath(AppUtilities.ConfigFile)
+                AppUtilities.DataFolder = AppUtilities.ProgramFolder & "\..\..\..\Files"
+                AppUtilities.LogFolder = AppUtilities.ProgramFolder & "\..\..\..\Files"
+                AppUtilities.ProgramFolder &= "\..\..\..\Files"
+                AppUtilities.ProgramFolder = Path.GetFullPath(AppUtilities.ProgramFolder)
             Else
                 isDebugging = False
                 AppUtilities.DataFolder = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\" & My.Application.Info.CompanyName & "\" & My.Application.Info.Title.Trim
@@ -50,7 +50,7 @@ Public Class MainForm
                     Directory.CreateDirectory(AppUtilities.LogFolder)
                 End If
                 If File.Exists(AppUtilities.LogFolder & "\Config-Cur.xdta") = False Then
-                    File.Copy(AppUtilities.ConfigFile & "\Config-Cur.xdta", AppUtilities.LogFolder & "\Config-Cur.xdta")
+                    File.Copy(AppUtilities.ProgramFolder & "\Config-Cur.xdta", AppUtilities.LogFolder & "\Config-Cur.xdta")
                 End If
             End If
             '
@@ -289,7 +289,7 @@ Public Class MainForm
     End Sub
     Private Sub HelpMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HelpMenuItem.Click
         Try
-            Process.Start(AppUtilities.ConfigFile & "\Help.pdf")
+            Process.Start(AppUtilities.ProgramFolder & "\Help.pdf")
         Catch ex As Exception
             AppUtilities.LogError(My.Application.Info.Version.ToString & " -> " & Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " -> " & Reflection.MethodBase.GetCurrentMethod().Name & " -> " & "(" & New StackFrame(1, True).GetMethod().Name & ")", ex)
         End Try
@@ -395,8 +395,8 @@ Public Class MainForm
                 Exit Sub
             End If
             '
-            If LicenseChecker.HashFile(AppUtilities.ConfigFile & "\PWM.dll") <> "71FD73C25344DA6B008A97E05E5CF2F8" Then
-                MessageBox.Show("Sorry, You have changed/removed the following required file, Please re-install this software to fix this issue!" & Environment.NewLine & AppUtilities.ConfigFile & "\PWM.dll", "Required File Has Been Modified!", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            If LicenseChecker.HashFile(AppUtilities.ProgramFolder & "\PWM.dll") <> "71FD73C25344DA6B008A97E05E5CF2F8" Then
+                MessageBox.Show("Sorry, You have changed/removed the following required file, Please re-install this software to fix this issue!" & Environment.NewLine & AppUtilities.ProgramFolder & "\PWM.dll", "Required File Has Been Modified!", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
             '
@@ -644,7 +644,7 @@ Public Class MainForm
     Sub FinalizeDocument(ByVal pdfLib As QPL_v1711.Library, ByVal addWatermark As Boolean)
         Try
             If addWatermark = True Then
-                File.Copy(AppUtilities.ConfigFile & "\PWM.dll", AppUtilities.LogFolder & "\wm.png", True)
+                File.Copy(AppUtilities.ProgramFolder & "\PWM.dll", AppUtilities.LogFolder & "\wm.png", True)
                 Dim pageCount As Integer = pdfLib.PageCount
                 pdfLib.AddImageFromFile(AppUtilities.LogFolder & "\wm.png", 6)
                 File.Delete(AppUtilities.LogFolder & "\wm.png")
