@@ -193,10 +193,10 @@ Module AppUtilities
                 Return
             End If
 
-            Dim sw_ = New System.IO.StreamWriter(filePath, append)
-            sw_.Write(content)
-            sw_.Close()
-            sw_.Dispose()
+            Dim writer = New System.IO.StreamWriter(filePath, append)
+            writer.Write(content)
+            writer.Close()
+            writer.Dispose()
         Catch ex As Exception
             LogError(My.Application.Info.Version.ToString() & " -> " & System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.Name & " -> " & System.Reflection.MethodBase.GetCurrentMethod().Name & " -> (" & New System.Diagnostics.StackFrame(1, True).GetMethod().Name & ")", ex)
         End Try
@@ -339,8 +339,8 @@ Module AppUtilities
     Public Function ContainsWideChar(ByVal text As String) As Boolean
         Try
             Dim UnicodeLevel As Integer = 255
-            For Each c1 As Char In text
-                If Convert.ToInt32(c1) > UnicodeLevel Then Return True
+            For Each character As Char In text
+                If Convert.ToInt32(character) > UnicodeLevel Then Return True
             Next
 
             Return False
@@ -352,12 +352,12 @@ Module AppUtilities
 
     Public Sub WriteDailyLog(ByVal category As String, ByVal name As String, ByVal content As String)
         Dim stamp As Date = Date.Now
-        Dim time_ As String = stamp.ToString("HHmmss")
+        Dim timeText As String = stamp.ToString("HHmmss")
         Dim folder As String = LogFolder & String.Format("\Log Files\{0}\{1}\{2}\{3}", stamp.ToString("yyyy"), stamp.ToString("MM"), stamp.ToString("dd"), category)
         If Not System.IO.Directory.Exists(folder) Then
             System.IO.Directory.CreateDirectory(folder)
         End If
-        Dim fileName As String = String.Format("\{0}-{1}.log", name, time_)
+        Dim fileName As String = String.Format("\{0}-{1}.log", name, timeText)
         WriteFile(folder & "\" & fileName, content, False, True)
     End Sub
 
@@ -366,8 +366,7 @@ Module AppUtilities
             If includeSelf Then group.Enabled = enabled
             For Each ctrl As Control In group.Controls
                 If TypeOf ctrl Is GroupBox Then
-                    Dim childGroup As GroupBox = DirectCast(ctrl, GroupBox)
-                    SetGroupEnabled(childGroup, enabled, True)
+                    SetGroupEnabled(DirectCast(ctrl, GroupBox), enabled, True)
                 Else
                     If Not ctrl.Tag Is Nothing Then
                         If ctrl.Tag.ToString <> "1" Then ctrl.Enabled = enabled

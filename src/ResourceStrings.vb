@@ -4,9 +4,9 @@
  Global.Microsoft.VisualBasic.HideModuleName()> _
 Friend Module ResourceStrings
 
-    Private resourceManager_0 As Global.System.Resources.ResourceManager
+    Private resourceMan As Global.System.Resources.ResourceManager
 
-    Private cultureInfo_0 As Global.System.Globalization.CultureInfo
+    Private resourceCulture As Global.System.Globalization.CultureInfo
 
     '<summary>
     '  Returns the cached ResourceManager instance used by this class.
@@ -16,13 +16,13 @@ Friend Module ResourceStrings
         Get
             ' Created on first use. Concurrent first calls may each build a manager; the last
             ' assignment is kept.
-            If Object.ReferenceEquals(resourceManager_0, Nothing) Then
+            If Object.ReferenceEquals(resourceMan, Nothing) Then
                 ' The base name must match the embedded resource name in this assembly, or lookups
                 ' throw MissingManifestResourceException.
                 Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("S_Ultra_PDF_Image_Replacer.Resources", GetType(ResourceStrings).Assembly)
-                resourceManager_0 = temp
+                resourceMan = temp
             End If
-            Return resourceManager_0
+            Return resourceMan
         End Get
     End Property
 
@@ -30,10 +30,10 @@ Friend Module ResourceStrings
     Friend Property Culture() As Global.System.Globalization.CultureInfo
         Get
             ' Nothing until assigned.
-            Return cultureInfo_0
+            Return resourceCulture
         End Get
         Set(value As Global.System.Globalization.CultureInfo)
-            cultureInfo_0 = value
+            resourceCulture = value
         End Set
     End Property
 End Module
