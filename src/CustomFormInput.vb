@@ -3,14 +3,14 @@ Public Class CustomFormInput
     ''' Only lays out the dialog. The caller shows it and reads txtInput and chkOption afterwards.
     ''' </summary>
     Sub ShowInput(ByVal message As String, ByVal title As String, Optional _
-                ByVal default_str As String = "", Optional ByVal pwd_char As _
+                ByVal defaultText As String = "", Optional ByVal passwordChar As _
                 String = "", Optional ByVal options As String = "", Optional ByVal multiline As Boolean = False)
         Try
-            Dim dif As Integer
+            Dim nextTop As Integer
             Me.lblMessage.Text = message
             Me.Text = title
 
-            dif = Me.lblMessage.Top + Me.lblMessage.Height + 10
+            nextTop = Me.lblMessage.Top + Me.lblMessage.Height + 10
             If multiline Then
                 Me.txtInput.Multiline = True
                 ' Multi-line makes the box four times as high, e.g. 20 to 80 pixels, and
@@ -18,23 +18,23 @@ Public Class CustomFormInput
                 Me.txtInput.Size = New Size(Me.txtInput.Width, Me.txtInput.Height * 4)
                 Me.txtInput.TextAlign = HorizontalAlignment.Left
             End If
-            Me.txtInput.Top = dif
-            dif = Me.txtInput.Top + Me.txtInput.Height + 10
+            Me.txtInput.Top = nextTop
+            nextTop = Me.txtInput.Top + Me.txtInput.Height + 10
             ' With the designer sizes, the label gives 12+13+10 = 35 and the box gives 35+20+10 =
             ' 65, so the window is 65+22+35 = 122 high.
-            Me.Height = dif + Me.cmdOk.Height + 35 'para ajustar el tamaño del window
+            Me.Height = nextTop + Me.cmdOk.Height + 35 'para ajustar el tamaño del window
             Me.cmdCancel.Left = Me.Width - (Me.cmdCancel.Width + 15)
             Me.cmdOk.Left = Me.cmdCancel.Left - (Me.cmdOk.Width + 10)
-            Me.cmdOk.Top = dif
-            Me.cmdCancel.Top = dif
+            Me.cmdOk.Top = nextTop
+            Me.cmdCancel.Top = nextTop
             Me.cmdOk.Visible = True : Me.cmdCancel.Visible = True
-            If default_str <> "" Then Me.txtInput.Text = default_str
+            If defaultText <> "" Then Me.txtInput.Text = defaultText
             ' Convert.ToChar needs a one-character string. Anything longer throws, is logged, and
             ' the remaining layout and centring are skipped.
-            If pwd_char <> "" Then Me.txtInput.PasswordChar = Convert.ToChar(pwd_char)
+            If passwordChar <> "" Then Me.txtInput.PasswordChar = Convert.ToChar(passwordChar)
             If options <> "" Then
                 Me.chkOption.Text = options : Me.chkOption.Visible = True
-                Me.chkOption.Top = dif
+                Me.chkOption.Top = nextTop
             End If
             'centrar formulario
             Me.Left = (Screen.PrimaryScreen.Bounds.Width - Me.Width) / 2

@@ -4,10 +4,10 @@ Public Class CustomFormMSG
     ''' read only when icon is None, and must then be set, or the error is logged and layout stops.
     ''' </summary>
     Sub ShowMessage(ByVal message As String, ByVal title As String, ByRef picBox As PictureBox, _
-ByVal buttons As String(), Optional ByVal options As String = "", Optional ByVal defaul_button As Integer = 1, _
+ByVal buttons As String(), Optional ByVal options As String = "", Optional ByVal defaultButton As Integer = 1, _
 Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.None)
         Try
-            Dim diff As Integer
+            Dim nextTop As Integer
             Me.lblMessage.Text = message 'uso el picturebox (PicIcon) en lugar del iconbox
             Me.Text = title
 
@@ -25,22 +25,22 @@ Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.None)
             ' example, a 32 pixel icon puts the label at 12+32+15 = 59.
             If (Me.picIcon.Width < 72) Then Me.lblMessage.Left = Me.picIcon.Left + Me.picIcon.Width + 15
             ' The buttons go 10 pixels below whichever is taller, the label or the icon.
-            If Me.lblMessage.Top + Me.lblMessage.Height > Me.picIcon.Top + Me.picIcon.Height Then diff = Me.lblMessage.Top + Me.lblMessage.Height + 10 Else diff = Me.picIcon.Top + Me.picIcon.Height + 10
+            If Me.lblMessage.Top + Me.lblMessage.Height > Me.picIcon.Top + Me.picIcon.Height Then nextTop = Me.lblMessage.Top + Me.lblMessage.Height + 10 Else nextTop = Me.picIcon.Top + Me.picIcon.Height + 10
             If Me.lblMessage.Left + Me.lblMessage.Width > Me.ClientRectangle.Width Then Me.Width = Me.lblMessage.Left + Me.lblMessage.Width + 15
-            Me.Height = diff + Me.cmdYes.Height + 35 'para ajustar el tamaño del window
+            Me.Height = nextTop + Me.cmdYes.Height + 35 'para ajustar el tamaño del window
             ' Captions are set before Left is computed because the buttons auto-size to their
             ' text. They are then packed right to left with 10 pixel gaps.
             Select Case buttons.GetUpperBound(0)
                 Case 0
                     Me.cmdYes.Text = buttons(0)
                     Me.cmdYes.Left = Me.Width - (Me.cmdYes.Width + 10)
-                    Me.cmdYes.Top = diff
+                    Me.cmdYes.Top = nextTop
                     Me.cmdYes.Visible = True
                 Case 1
                     Me.cmdYes.Text = buttons(0) : Me.cmdNo.Text = buttons(1)
                     Me.cmdNo.Left = Me.Width - (Me.cmdNo.Width + 10)
                     Me.cmdYes.Left = Me.cmdNo.Left - (Me.cmdYes.Width + 10)
-                    Me.cmdYes.Top = diff : Me.cmdNo.Top = diff
+                    Me.cmdYes.Top = nextTop : Me.cmdNo.Top = nextTop
                     Me.cmdYes.Visible = True : Me.cmdNo.Visible = True
                 Case 2
                     Me.cmdYes.Text = buttons(0) : Me.cmdNo.Text = buttons(1)
@@ -48,12 +48,12 @@ Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.None)
                     Me.cmdCancel.Left = Me.Width - (Me.cmdCancel.Width + 10)
                     Me.cmdNo.Left = Me.cmdCancel.Left - (Me.cmdNo.Width + 10)
                     Me.cmdYes.Left = Me.cmdNo.Left - (Me.cmdYes.Width + 10)
-                    Me.cmdYes.Top = diff : Me.cmdNo.Top = diff : Me.cmdCancel.Top = diff
+                    Me.cmdYes.Top = nextTop : Me.cmdNo.Top = nextTop : Me.cmdCancel.Top = nextTop
                     Me.cmdYes.Visible = True : Me.cmdNo.Visible = True : Me.cmdCancel.Visible = True
             End Select
             ' TabIndex 0 makes this button the first to take focus. Other values keep cmdYes
             ' first.
-            Select Case defaul_button
+            Select Case defaultButton
                 Case 1 : Me.cmdYes.TabIndex = 0
                 Case 2 : Me.cmdNo.TabIndex = 0
                 Case 3 : Me.cmdCancel.TabIndex = 0
@@ -61,7 +61,7 @@ Optional ByVal icon As MessageBoxIcon = MessageBoxIcon.None)
 
             If options <> "" Then
                 Me.chkOption.Text = options : Me.chkOption.Visible = True
-                Me.chkOption.Top = diff
+                Me.chkOption.Top = nextTop
             End If
             'centrar formulario
             Me.Left = (Screen.PrimaryScreen.Bounds.Width - Me.Width) / 2
