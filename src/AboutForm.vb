@@ -63,29 +63,30 @@ Public Class AboutForm
     ''' </summary>
     Private Sub AboutForm_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         Try
-            Dim gp As New GraphicsPath
-            Dim d As Integer = 25
-            ' Rounds d down to a multiple of ten: 25 becomes 20, giving arcs 20 pixels wide and a
-            ' half-height offset of 10.
-            If (d Mod 10 <> 0) Then
-                d -= (d Mod 10)
+            Dim outline As New GraphicsPath
+            Dim diameter As Integer = 25
+            ' Rounds diameter down to a multiple of ten: 25 becomes 20, giving arcs 20 pixels wide
+            ' and a half-height offset of 10.
+            If (diameter Mod 10 <> 0) Then
+                diameter -= (diameter Mod 10)
             End If
 
-            Dim r0 As New Rectangle(0, Me.Height - d, d, d)
-            Dim r1 As New Rectangle(Me.Width - d + 1, Me.Height - d, d, d)
+            Dim bottomLeft As New Rectangle(0, Me.Height - diameter, diameter, diameter)
+            Dim bottomRight As New Rectangle(Me.Width - diameter + 1, Me.Height - diameter, diameter, diameter)
 
-            gp.AddArc(0, 0, d, d, 180, 90)
+            outline.AddArc(0, 0, diameter, diameter, 180, 90)
             ' The +1 shifts the right-hand arcs one pixel; on the 500 by 300 form they start at x
             ' 481.
-            gp.AddArc(Me.Width - d + 1, 0, d, d, 270, 90)
-            ' Fills the body between the top and bottom arcs, from y 10 to y 290 when d is 20.
-            gp.AddRectangle(New Rectangle(0, CInt(d / 2), Me.Width, Me.Height - d))
-            gp.AddArc(r0, -270, 90)
-            gp.AddArc(r1, 360, 90)
+            outline.AddArc(Me.Width - diameter + 1, 0, diameter, diameter, 270, 90)
+            ' Fills the body between the top and bottom arcs, from y 10 to y 290 when diameter is
+            ' 20.
+            outline.AddRectangle(New Rectangle(0, CInt(diameter / 2), Me.Width, Me.Height - diameter))
+            outline.AddArc(bottomLeft, -270, 90)
+            outline.AddArc(bottomRight, 360, 90)
 
             ' The region is rebuilt on every paint so it follows the current size.
-            Me.Region = New Region(gp)
-            gp.Dispose()
+            Me.Region = New Region(outline)
+            outline.Dispose()
 
         Catch ex As Exception
             AppUtilities.LogError(My.Application.Info.Version.ToString & " -> " & System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.Name & " -> " & System.Reflection.MethodBase.GetCurrentMethod().Name & " -> (" & (New System.Diagnostics.StackFrame(1, True)).GetMethod.Name & ")", ex) ' Leave a message in log file.
@@ -94,13 +95,13 @@ Public Class AboutForm
 
     Private Sub lnkTitle_LinkClicked(sender As Object, e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkTitle.LinkClicked
         Try
-            Dim str As String = My.Application.Info.Title
+            Dim pageName As String = My.Application.Info.Title
             ' Spaces become hyphens before plus signs are dropped, so "A + B" becomes "a--b".
-            str = str.Replace(" ", "-")
-            str = str.Replace("+", "")
-            str = str.ToLower
+            pageName = pageName.Replace(" ", "-")
+            pageName = pageName.Replace("+", "")
+            pageName = pageName.ToLower
 
-            Process.Start("https://www.brightline-soft.example/" & str & ".php")
+            Process.Start("https://www.brightline-soft.example/" & pageName & ".php")
         Catch ex As Exception
             AppUtilities.LogError(My.Application.Info.Version.ToString & " -> " & System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.Name & " -> " & System.Reflection.MethodBase.GetCurrentMethod().Name & " -> (" & (New System.Diagnostics.StackFrame(1, True)).GetMethod.Name & ")", ex) ' Leave a message in log file.
         End Try
