@@ -468,7 +468,7 @@ Public Class MainForm
                         'convert to grayscale
                         Dim converter As New Process
                         converter.StartInfo.FileName = commonFilesFolder & "\Contoso Software\System\SI.dll"
-                        converter.StartInfo.Arguments = Convert.ToChar(34) & imagePath & Convert.ToChar(34) & " /ini=" & Convert.ToChar(34) & AppUtilities.LogFolder & "\" & Convert.ToChar(34) & " /gray /jpgq=95 /silent /convert=" & Convert.ToChar(34) & AppUtilities.LogFolder & "\Temp.jpg" & Convert.ToChar(34)
+                        converter.StartInfo.Arguments = ControlChars.Quote & imagePath & ControlChars.Quote & " /ini=" & ControlChars.Quote & AppUtilities.LogFolder & "\" & ControlChars.Quote & " /gray /jpgq=95 /silent /convert=" & ControlChars.Quote & AppUtilities.LogFolder & "\Temp.jpg" & ControlChars.Quote
                         converter.StartInfo.ErrorDialog = False
                         converter.StartInfo.UseShellExecute = False
                         converter.StartInfo.CreateNoWindow = True
