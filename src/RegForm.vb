@@ -10,17 +10,17 @@ Public Class RegForm
                 txtEmail.Focus()
                 Exit Sub
             ElseIf Not txtEmail.Text.IndexOf("@") >= 0 Then
-                Dim sx As String = "Please provide a valid email address!"
-                sx = sx & Environment.NewLine & Environment.NewLine
-                sx = sx & "Example:" & Environment.NewLine & "support@vendor.example"
-                MessageBox.Show(sx, "Invalid E-mail Address!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Dim message As String = "Please provide a valid email address!"
+                message = message & Environment.NewLine & Environment.NewLine
+                message = message & "Example:" & Environment.NewLine & "support@vendor.example"
+                MessageBox.Show(message, "Invalid E-mail Address!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 txtEmail.Focus()
                 Exit Sub
             ElseIf Not txtEmail.Text.IndexOf(".") >= 0 Then
-                Dim sx As String = "Please provide a valid email address!"
-                sx = sx & Environment.NewLine & Environment.NewLine
-                sx = sx & "Example:" & Environment.NewLine & "support@vendor.example"
-                MessageBox.Show(sx, "Invalid E-mail Address!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Dim message As String = "Please provide a valid email address!"
+                message = message & Environment.NewLine & Environment.NewLine
+                message = message & "Example:" & Environment.NewLine & "support@vendor.example"
+                MessageBox.Show(message, "Invalid E-mail Address!", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 txtEmail.Focus()
                 Exit Sub
             End If
