@@ -77,7 +77,9 @@ Namespace QPL_v1711
         ''' <summary>Writes the selected image as JPEG (as stored) or, for 8-bit gray or RGB samples, as a bitmap.</summary>
         Public Function SaveImageToFile(ByVal imageFileName As String) As Integer
             Dim image As PdfDictionary = imageObjects(selectedId)
-            If image.Elements.GetValue("/Filter")?.ToString() = "/DCTDecode" Then
+            Dim filter As PdfItem = image.Elements.GetValue("/Filter")
+            If TypeOf filter Is PdfArray AndAlso DirectCast(filter, PdfArray).Elements.Count = 1 Then filter = DirectCast(filter, PdfArray).Elements(0)
+            If filter?.ToString() = "/DCTDecode" Then
                 File.WriteAllBytes(imageFileName, image.Stream.Value)
                 Return 1
             End If

@@ -78,6 +78,12 @@ Public Class PdfJobTests
                    Ui.Raise(form, "lstVImage_Click")
                    Dim preview As Bitmap = CType(form.picPDF.Image, Bitmap)
                    Assert.Equal(Color.Blue.ToArgb(), preview.GetPixel(preview.Width \ 2, preview.Height \ 2).ToArgb())
+                   ' The JPEG, passed on as stored.
+                   form.lstVImage.Items(0).Selected = True
+                   Ui.Raise(form, "lstVImage_Click")
+                   preview = CType(form.picPDF.Image, Bitmap)
+                   Assert.True(preview.GetPixel(preview.Width \ 2, preview.Height \ 2).R > 200)
+                   Assert.True(preview.GetPixel(preview.Width \ 2, preview.Height \ 2).G < 50)
                End Sub)
         ' The preview opens the file again with the password given at opening.
         Assert.Empty(ui.Messages)

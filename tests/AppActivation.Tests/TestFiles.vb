@@ -5,7 +5,8 @@ Imports PdfSharp.Pdf
 ''' <summary>Input files made for the tests: PDFs with and without images, and image files.</summary>
 Friend Module TestFiles
     ''' <summary>
-    ''' Two pages: a red 120x80 JPEG on both, a blue 60x60 PNG on the first; password "" for none.
+    ''' Two pages: a red 120x80 JPEG on both, its filter a one-element array as some writers store
+    ''' it, and a blue 60x60 PNG on the first; password "" for none.
     ''' </summary>
     Public Function TwoImagePdf(ByVal folder As String, Optional ByVal password As String = "") As String
         Dim document As New PdfDocument()
@@ -17,6 +18,9 @@ Friend Module TestFiles
         Using gfx As XGraphics = XGraphics.FromPdfPage(document.AddPage())
             gfx.DrawImage(red, 100, 100, 120, 80)
         End Using
+        Dim xObjects As PdfDictionary = document.Pages(0).Resources.Elements.GetDictionary("/XObject")
+        Dim jpeg As PdfDictionary = CType(xObjects.Elements.GetReference(xObjects.Elements.Keys.First()).Value, PdfDictionary)
+        jpeg.Elements("/Filter") = New PdfArray(document, New PdfName("/DCTDecode"))
         If password <> "" Then document.SecuritySettings.UserPassword = password
         Dim file As String = Path.Combine(folder, If(password = "", "two-images.pdf", "locked.pdf"))
         document.Save(file)
